@@ -1,3 +1,8 @@
+/// <summary>
+/// The native instance handle that WinMain's signature names; nothing reads it.
+/// </summary>
+internal struct HINSTANCE__ { }
+
 internal class Module
 {
 	/// <summary>
@@ -40,12 +45,17 @@ internal class Module
 	[System.Runtime.InteropServices.DllImport("cryp2007.dll")]
 	public static extern short UsersUpdate();
 
+	// Windows Forms needs a single-threaded apartment for OLE features such as the clipboard,
+	// drag-and-drop and common dialogs. The apartment must be set before the thread starts, so
+	// [STAThread] on Main sets it.
+	[System.STAThread]
+	public unsafe static int Main()
+	{
+		return WinMain(null, null, null, 0);
+	}
+
 	public unsafe static int WinMain(HINSTANCE__* hInstance, HINSTANCE__* hPrevInstance, sbyte* lpCmdLine, int nCmdShow)
 	{
-		// Windows Forms needs a single-threaded apartment for OLE features such as the clipboard,
-		// drag-and-drop and common dialogs. The apartment must be set before any COM use on this
-		// thread.
-		System.Threading.Thread.CurrentThread.ApartmentState = System.Threading.ApartmentState.STA;
 		System.Windows.Forms.Application.Run(new Template.Form1());
 		// Run blocks until Form1 closes, so 0 is returned only after the main window is gone.
 		return 0;
