@@ -11,9 +11,9 @@ using Xunit;
 
 public class ProgramTests
 {
-	// Starts the program as its user does, through Module.Main, and hands each window it opens to
-	// act once, on the program's own message loop. Returns when the program ends; a program still
-	// running after 30 seconds has its windows closed and fails the test.
+	// Starts the program as its user does, with the runtime calling Module.Main, and hands each
+	// window it opens to act once, on the program's own message loop. Returns when the program
+	// ends; a program still running after 30 seconds has its windows closed and fails the test.
 	static List<Form> RunProgram(Action<Form> act)
 	{
 		var seen = new List<Form>();
@@ -35,7 +35,7 @@ public class ProgramTests
 		timer.Start();
 		try
 		{
-			Assert.Equal(0, Module.Main());
+			Assert.Equal(0, AppDomain.CurrentDomain.ExecuteAssembly(typeof(Module).Assembly.Location));
 		}
 		finally
 		{
@@ -54,7 +54,10 @@ public class ProgramTests
 	[Fact]
 	public void T1_UnlicensedStartOpensTheDialogAndEndsWhenItCloses()
 	{
-		RunDialog(dlg => dlg.Close());
+		var apartment = System.Threading.ApartmentState.Unknown;
+		RunDialog(dlg => { apartment = System.Threading.Thread.CurrentThread.GetApartmentState(); dlg.Close(); });
+		// The clipboard, drag-and-drop and common dialogs need a single-threaded apartment.
+		Assert.Equal(System.Threading.ApartmentState.STA, apartment);
 	}
 
 	[Fact]
