@@ -1,5 +1,5 @@
 Public Class CryptoTests
-    ' S1: the library writes this machine's code into ci's buffer, and it comes back to the caller.
+    ' The library writes this machine's code into ci's buffer, and it comes back to the caller.
     <Fact>
     Public Sub CryptoHandsTheCodeBackThroughCi()
         Dim cf As String = Space(20)

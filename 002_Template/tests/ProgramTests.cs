@@ -52,7 +52,7 @@ public class ProgramTests
 	}
 
 	[Fact]
-	public void T1_UnlicensedStartOpensTheDialogAndEndsWhenItCloses()
+	public void UnlicensedStartOpensTheDialogAndEndsWhenItCloses()
 	{
 		var apartment = System.Threading.ApartmentState.Unknown;
 		RunDialog(dlg => { apartment = System.Threading.Thread.CurrentThread.GetApartmentState(); dlg.Close(); });
@@ -61,7 +61,7 @@ public class ProgramTests
 	}
 
 	[Fact]
-	public void T2_DialogShowsThisMachinesSerializationCode()
+	public void DialogShowsThisMachinesSerializationCode()
 	{
 		var expected = new StringBuilder(256);
 		Cryp2007.GetEncryptedInfo(expected);
@@ -72,7 +72,7 @@ public class ProgramTests
 	}
 
 	[Fact]
-	public void T3_PrepareTransferWritesTheTransferFileAndKeepsTheDialogOpen()
+	public void PrepareTransferWritesTheTransferFileAndKeepsTheDialogOpen()
 	{
 		File.Delete("cryp2007.trf");
 		bool open = false;
@@ -87,7 +87,7 @@ public class ProgramTests
 	}
 
 	[Fact]
-	public void T4_ImportLicenseClosesWithOk()
+	public void ImportLicenseClosesWithOk()
 	{
 		var dialog = RunDialog(dlg => dlg.Transfer.PerformClick());
 		Assert.Equal(DialogResult.OK, dialog.DialogResult);
@@ -96,21 +96,21 @@ public class ProgramTests
 	[Theory]
 	[InlineData("")]
 	[InlineData("1234-5678-9ABC")]
-	public void T5_EnterActivationCodeClosesWithOkAndStaysUnlicensed(string code)
+	public void EnterActivationCodeClosesWithOkAndStaysUnlicensed(string code)
 	{
 		var dialog = RunDialog(dlg => { dlg.ActCode.Text = code; dlg.BEnter.PerformClick(); });
 		Assert.Equal(DialogResult.OK, dialog.DialogResult);
 	}
 
 	[Fact]
-	public void T6_CancelClosesWithCancel()
+	public void CancelClosesWithCancel()
 	{
 		var dialog = RunDialog(dlg => dlg.BClose.PerformClick());
 		Assert.Equal(DialogResult.Cancel, dialog.DialogResult);
 	}
 
 	[Fact]
-	public void T7_InternetActivationReportsAWrongPassword()
+	public void InternetActivationReportsAWrongPassword()
 	{
 		var seen = RunProgram(form =>
 		{
