@@ -363,15 +363,15 @@ namespace Template
 
 		private void BEnter_Click(object sender, System.EventArgs e)
 		{
-			string SerString;
+			string ActString;
 
 			// An empty box is replaced by a fixed placeholder, so the native call never receives
 			// an empty string.
 			if(ActCode.Text.Length==0)
-				SerString="0-0-0-0-0-0";
+				ActString="0-0-0-0-0-0";
 			else
-				SerString=ActCode.Text;
-			Cryp2007.SetActivationCode(SerString);
+				ActString=ActCode.Text;
+			Cryp2007.SetActivationCode(ActString);
 					
 			// The dialog closes with OK whatever SetActivationCode returns, so OK alone does not
 			// mean the code was accepted.
@@ -393,7 +393,7 @@ namespace Template
 
 			// These capacities match the SerCode box (20 characters) and the ActCode box (64
 			// characters).
-			StringBuilder sever=new StringBuilder(20);
+			StringBuilder Ser=new StringBuilder(20);
 			StringBuilder inetres=new StringBuilder(64);
 
 			Url="www.activation-server.example";
@@ -406,8 +406,8 @@ namespace Template
 			else
 				SendPass=Passwd.Text;
 
-			Cryp2007.GetEncryptedInfo(sever);
-			SendCode=sever.ToString();	
+			Cryp2007.GetEncryptedInfo(Ser);
+			SendCode=Ser.ToString();	
 						
 			// Only a return of exactly 1 counts as success; any other value reports a connection
 			// error and closes the dialog without asking for a code.
