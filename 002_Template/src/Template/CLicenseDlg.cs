@@ -89,7 +89,7 @@ namespace Template
 			this.BClose.BackColor = System.Drawing.SystemColors.Control;
 			this.BClose.Cursor = System.Windows.Forms.Cursors.Default;
 			this.BClose.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
-			this.BClose.Font = new System.Drawing.Font("Arial", 8.25F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.BClose.Font = new System.Drawing.Font("Arial", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.BClose.ForeColor = System.Drawing.SystemColors.ControlText;
 			this.BClose.Location = new System.Drawing.Point(360, 196);
 			this.BClose.Name = "BClose";
@@ -106,7 +106,7 @@ namespace Template
 			this.ActCode.BackColor = System.Drawing.SystemColors.Window;
 			this.ActCode.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper;
 			this.ActCode.Cursor = System.Windows.Forms.Cursors.IBeam;
-			this.ActCode.Font = new System.Drawing.Font("Arial", 8F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.ActCode.Font = new System.Drawing.Font("Arial", 8F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.ActCode.ForeColor = System.Drawing.SystemColors.WindowText;
 			this.ActCode.Location = new System.Drawing.Point(208, 132);
 			this.ActCode.MaxLength = 64;
@@ -121,7 +121,7 @@ namespace Template
 			this.Frame3.BackColor = System.Drawing.SystemColors.Control;
 			this.Frame3.Controls.AddRange(new System.Windows.Forms.Control[] {
 																				 this.Label10});
-			this.Frame3.Font = new System.Drawing.Font("Arial", 8F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.Frame3.Font = new System.Drawing.Font("Arial", 8F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.Frame3.ForeColor = System.Drawing.SystemColors.ControlText;
 			this.Frame3.Location = new System.Drawing.Point(8, 228);
 			this.Frame3.Name = "Frame3";
@@ -134,7 +134,7 @@ namespace Template
 			//
 			this.Label10.BackColor = System.Drawing.SystemColors.Control;
 			this.Label10.Cursor = System.Windows.Forms.Cursors.Default;
-			this.Label10.Font = new System.Drawing.Font("Arial", 8F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.Label10.Font = new System.Drawing.Font("Arial", 8F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.Label10.ForeColor = System.Drawing.SystemColors.ControlText;
 			this.Label10.Location = new System.Drawing.Point(32, 16);
 			this.Label10.Name = "Label10";
@@ -150,7 +150,7 @@ namespace Template
 			this.Transfer.BackColor = System.Drawing.SystemColors.Control;
 			this.Transfer.Cursor = System.Windows.Forms.Cursors.Default;
 			this.Transfer.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
-			this.Transfer.Font = new System.Drawing.Font("Arial", 8.25F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.Transfer.Font = new System.Drawing.Font("Arial", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.Transfer.ForeColor = System.Drawing.SystemColors.ControlText;
 			this.Transfer.Location = new System.Drawing.Point(112, 196);
 			this.Transfer.Name = "Transfer";
@@ -165,7 +165,7 @@ namespace Template
 			this.Prepare.BackColor = System.Drawing.SystemColors.Control;
 			this.Prepare.Cursor = System.Windows.Forms.Cursors.Default;
 			this.Prepare.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
-			this.Prepare.Font = new System.Drawing.Font("Arial", 8.25F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.Prepare.Font = new System.Drawing.Font("Arial", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.Prepare.ForeColor = System.Drawing.SystemColors.ControlText;
 			this.Prepare.Location = new System.Drawing.Point(8, 196);
 			this.Prepare.Name = "Prepare";
@@ -180,7 +180,7 @@ namespace Template
 			this.BEnter.BackColor = System.Drawing.SystemColors.Control;
 			this.BEnter.Cursor = System.Windows.Forms.Cursors.Default;
 			this.BEnter.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
-			this.BEnter.Font = new System.Drawing.Font("Arial", 8.25F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.BEnter.Font = new System.Drawing.Font("Arial", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.BEnter.ForeColor = System.Drawing.SystemColors.ControlText;
 			this.BEnter.Location = new System.Drawing.Point(216, 196);
 			this.BEnter.Name = "BEnter";
@@ -200,7 +200,7 @@ namespace Template
 																				 this.Label3,
 																				 this.Label2,
 																				 this.SerCode});
-			this.Frame2.Font = new System.Drawing.Font("Arial", 8F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.Frame2.Font = new System.Drawing.Font("Arial", 8F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.Frame2.ForeColor = System.Drawing.SystemColors.ControlText;
 			this.Frame2.Location = new System.Drawing.Point(8, 52);
 			this.Frame2.Name = "Frame2";
@@ -240,7 +240,7 @@ namespace Template
 			//
 			this.Label3.BackColor = System.Drawing.SystemColors.Control;
 			this.Label3.Cursor = System.Windows.Forms.Cursors.Default;
-			this.Label3.Font = new System.Drawing.Font("Arial", 8F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.Label3.Font = new System.Drawing.Font("Arial", 8F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.Label3.ForeColor = System.Drawing.SystemColors.ControlText;
 			this.Label3.Location = new System.Drawing.Point(280, 104);
 			this.Label3.Name = "Label3";
@@ -254,7 +254,7 @@ namespace Template
 			//
 			this.Label2.BackColor = System.Drawing.SystemColors.Control;
 			this.Label2.Cursor = System.Windows.Forms.Cursors.Default;
-			this.Label2.Font = new System.Drawing.Font("Arial", 8F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.Label2.Font = new System.Drawing.Font("Arial", 8F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.Label2.ForeColor = System.Drawing.SystemColors.ControlText;
 			this.Label2.Location = new System.Drawing.Point(8, 40);
 			this.Label2.Name = "Label2";
@@ -271,7 +271,7 @@ namespace Template
 			this.SerCode.BackColor = System.Drawing.SystemColors.Window;
 			this.SerCode.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper;
 			this.SerCode.Cursor = System.Windows.Forms.Cursors.IBeam;
-			this.SerCode.Font = new System.Drawing.Font("Arial", 8F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.SerCode.Font = new System.Drawing.Font("Arial", 8F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.SerCode.ForeColor = System.Drawing.SystemColors.WindowText;
 			this.SerCode.Location = new System.Drawing.Point(8, 16);
 			this.SerCode.MaxLength = 20;
@@ -287,7 +287,7 @@ namespace Template
 			this.Frame1.BackColor = System.Drawing.SystemColors.Control;
 			this.Frame1.Controls.AddRange(new System.Windows.Forms.Control[] {
 																				 this.Label1});
-			this.Frame1.Font = new System.Drawing.Font("Arial", 8F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.Frame1.Font = new System.Drawing.Font("Arial", 8F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.Frame1.ForeColor = System.Drawing.SystemColors.ControlText;
 			this.Frame1.Location = new System.Drawing.Point(8, 1);
 			this.Frame1.Name = "Frame1";
@@ -300,7 +300,7 @@ namespace Template
 			//
 			this.Label1.BackColor = System.Drawing.SystemColors.Control;
 			this.Label1.Cursor = System.Windows.Forms.Cursors.Default;
-			this.Label1.Font = new System.Drawing.Font("Arial", 8F, ((System.Drawing.FontStyle)(0)), System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.Label1.Font = new System.Drawing.Font("Arial", 8F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
 			this.Label1.ForeColor = System.Drawing.SystemColors.ControlText;
 			this.Label1.Location = new System.Drawing.Point(72, 16);
 			this.Label1.Name = "Label1";
