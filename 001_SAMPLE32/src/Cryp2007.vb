@@ -9,5 +9,5 @@ Module CRYP2007
     ''' </summary>
     Declare Function Crypto Lib "cryp2007.dll" (ByVal re As Short, ByVal rn As Short, ByVal da As Short, ByVal us As Short, ByVal ne As Short, ByVal sc As Short, <MarshalAs(UnmanagedType.LPStr)> ByRef cf As String, <MarshalAs(UnmanagedType.LPStr)> ByRef ci As String, ByVal df As Short) As Short
     Declare Function UsersUpdate Lib "cryp2007.dll" () As Short
-	Declare Function SetTransferCode Lib "cryp2007.dll" (ByVal X As Short) As Short
+	Declare Function SetTransferCode Lib "cryp2007.dll" (ByVal ne As Short) As Short
 End Module
